@@ -36,11 +36,22 @@ Friend Class MICodeDomSerializer
     'Get the parent object
     Dim parent As MILocalizableForm = CType(CType(manager, DesignerSerializationManager).Container.Components(0), MILocalizableForm)
 
+    ApplyResources(parent)
+
+    'return the serialized object
+    Return parentSerializer
+  End Function
+
+  ''' <summary>
+  ''' Shows the texts of the form's Culture: on a designer load, and at run time through
+  ''' Dictionary.ApplyResources.
+  ''' </summary>
+  Friend Sub ApplyResources(ByVal parent As MILocalizableForm)
     'if the form has no localized text and the translated texts are shown wit the proper names - 
     'Form1.btnOK.Text => data would display [TRANSLATED]
     If parent.Culture = MILocalizableForm.SupportedCultures.None Then
       ' With no culture selected, the designer shows the texts exactly as stored in the code.
-      Return parentSerializer
+      Return
     End If
 
     'Get the language
@@ -88,10 +99,7 @@ Friend Class MICodeDomSerializer
       'Reading the localized names of the controls hosted by the parent
       ReadLocalizedControlCollection(tt, parent)
     End If
-
-    'return the serialized object
-    Return parentSerializer
-  End Function
+  End Sub
 
   'Specifies the method of serializing components.
   Public Overloads Overrides Function Serialize(ByVal manager As IDesignerSerializationManager, ByVal value As Object) As Object
@@ -182,7 +190,17 @@ Friend Class MICodeDomSerializer
   ''' tooltips are then skipped.
   ''' </summary>
   Private Function GetToolTipComponent(ByRef frm As MILocalizableForm) As ToolTip
-    For Each obj As Object In frm.Container.Components
+    Dim components As IContainer = frm.Container
+
+    If components Is Nothing Then
+      ' A running form is not sited: its ToolTip is in the components field that the designer
+      ' writes into the form's class.
+      Dim field As FieldInfo = frm.GetType().GetField("components", BindingFlags.NonPublic Or BindingFlags.Instance)
+      If field IsNot Nothing Then components = CType(field.GetValue(frm), IContainer)
+      If components Is Nothing Then Return Nothing
+    End If
+
+    For Each obj As Object In components.Components
       If TypeOf obj Is ToolTip Then
         Return CType(obj, ToolTip)
       End If
@@ -196,6 +214,11 @@ Friend Class MICodeDomSerializer
   ''' Only a MainMenu is found, the first one in the container.
   ''' </summary>
   Private Function GetMainMenuComponent(ByRef frm As Form) As MainMenu
+    ' A running form is not sited, and its menu is its own.
+    If frm.Container Is Nothing Then
+      Return frm.Menu
+    End If
+
     For Each obj As Object In frm.Container.Components
       If TypeOf obj Is MainMenu Then
         Return CType(obj, MainMenu)
