@@ -342,16 +342,18 @@ Friend Class MICodeDomSerializer
     'Scan through each control in the form's control collection for recognized types.
     For Each ctl As Control In parent.Controls
 
-      ' TabPage derives from Panel, so tab pages recurse through this branch and the TabPage
-      ' branch below is never reached.
-      If TypeOf ctl Is Panel Then
+      ' TabPage derives from Panel, so it is excluded here to reach its own branch, which also
+      ' loads its caption.
+      If TypeOf ctl Is Panel AndAlso Not TypeOf ctl Is TabPage Then
         ReadLocalizedControlCollection(formToolTip, ctl)
       ElseIf TypeOf ctl Is GroupBox Then
         ReadLocalizedControlCollection(formToolTip, ctl)
+        ReadLocalizedText(ctl)
       ElseIf TypeOf ctl Is TabControl Then
         ReadLocalizedControlCollection(formToolTip, ctl)
       ElseIf TypeOf ctl Is TabPage Then
         ReadLocalizedControlCollection(formToolTip, ctl)
+        ReadLocalizedText(ctl)
       ElseIf TypeOf ctl Is TableLayoutPanel Then
         ReadLocalizedControlCollection(formToolTip, ctl)
       ElseIf TypeOf ctl Is SplitContainer Then
@@ -383,11 +385,7 @@ Friend Class MICodeDomSerializer
       ElseIf TypeOf ctl Is PictureBox Then
         'do not read
       Else 'Load the other controls - considered other controls, not defined in this sample
-        If resourcesTable.Contains(ctl.Name + ".Text") Then
-          ctl.Text = resourcesTable(ctl.Name + ".Text").ToString
-        Else
-          ctl.Text = "NOT TRANSLATED"
-        End If
+        ReadLocalizedText(ctl)
       End If
 
       'load the ToolTip texts
@@ -401,6 +399,15 @@ Friend Class MICodeDomSerializer
         End If
       End If
     Next ctl
+  End Sub
+
+  'Loads a caption; a missing key gives "NOT TRANSLATED"
+  Private Sub ReadLocalizedText(ByVal ctl As Control)
+    If resourcesTable.Contains(ctl.Name + ".Text") Then
+      ctl.Text = resourcesTable(ctl.Name + ".Text").ToString
+    Else
+      ctl.Text = "NOT TRANSLATED"
+    End If
   End Sub
 
   ''' <summary>

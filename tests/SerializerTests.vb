@@ -115,7 +115,7 @@ Public Class SerializerTests
   End Sub
 
   <Fact>
-  Public Sub LoadShowsTheCultureTexts()
+  Public Sub LoadShowsTheCultureTextsAndTheNextSaveKeepsThem()
     WriteFile(FileName("de"), "F1.Text", "Titel", "btnOK.Text", "Gut", "grpOptions.Text", "Optionen", "tabMain.Text", "Haupt",
               "mnuFile.Text", "Datei", "F1.btnOK.ToolTip", "Drücken")
     Load()
@@ -124,9 +124,14 @@ Public Class SerializerTests
     form.Culture = MILocalizableForm.SupportedCultures.German
     Load()
 
-    Assert.Equal({"Titel", "Gut", "NOT TRANSLATED", "Your name"}, {form.Text, btnOK.Text, lblName.Text, txtName.Text})
+    Assert.Equal({"Titel", "Gut", "Optionen", "Haupt", "NOT TRANSLATED", "Your name"},
+                 {form.Text, btnOK.Text, grpOptions.Text, tabMain.Text, lblName.Text, txtName.Text})
     Assert.Equal({"Drücken", ""}, {tip.GetToolTip(btnOK), tip.GetToolTip(txtName)})
     Assert.Equal({"Datei", "Open"}, {mnuFile.Text, mnuOpen.Text})
 
+    form.SaveCulture = MILocalizableForm.SupportedCultures.German
+    Save()
+    Dim saved As Hashtable = ReadFile(FileName("de"))
+    Assert.Equal({"Optionen", "Haupt"}, {saved("grpOptions.Text"), saved("tabMain.Text")})
   End Sub
 End Class
