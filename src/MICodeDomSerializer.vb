@@ -325,12 +325,8 @@ Friend Class MICodeDomSerializer
     If TypeOf parent Is Form Then
       Dim frm As Form = CType(parent, Form)
 
-      If resourcesTable.Contains(parent.Name + ".Text") Then
-        parent.Text = resourcesTable(parent.Name + ".Text").ToString
-      Else
-        ' A missing key is made visible instead of keeping the designed caption.
-        parent.Text = "NOT TRANSLATED"
-      End If
+      ' A missing key is made visible instead of keeping the designed caption.
+      ReadLocalizedText(parent)
 
       Dim mainMenu As MainMenu = GetMainMenuComponent(frm)
 
