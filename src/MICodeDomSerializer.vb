@@ -57,12 +57,8 @@ Friend Class MICodeDomSerializer
     'Get the language
     Dim lang As String = New CultureInfo(parent.Culture).TwoLetterISOLanguageName
 
-    'Get the resources path
-    Dim res As String = parent.ResourcePath
-    Dim resPath As String = String.Empty
-
     'Get the resource file name
-    resPath = Path.Combine(res, String.Format(resourcesFileName, lang))
+    Dim resPath As String = Path.Combine(parent.ResourcePath, String.Format(resourcesFileName, lang))
 
     'If there is a resource file name
     If resPath <> String.Empty Then
@@ -122,12 +118,8 @@ Friend Class MICodeDomSerializer
         'The language
         Dim lang As String = New CultureInfo(parent.Culture).TwoLetterISOLanguageName
 
-        'Get the resource path which will save the localized texts
-        Dim res As String = parent.ResourcePath
-        Dim resPath As String = String.Empty
-
         'Get the resource file name
-        resPath = Path.Combine(res, String.Format(resourcesFileName, lang))
+        Dim resPath As String = Path.Combine(parent.ResourcePath, String.Format(resourcesFileName, lang))
 
         'If the resource does not exist, it should be created
         If Not resPath = String.Empty AndAlso Not File.Exists(resPath) Then
@@ -146,28 +138,22 @@ Friend Class MICodeDomSerializer
     ' below is written either way.
     If TypeOf parentSerializer Is System.CodeDom.CodeStatementCollection Then
       'Add the call to load the localized resources in all cases
-      Dim cse2 As CodeSnippetExpression = New CodeSnippetExpression("Me")
       ' The generated line names the type by its full namespace as a plain string, so renaming
       ' that type must be mirrored here.
       Dim addForLanguageMethodInvoke As CodeMethodInvokeExpression = New CodeMethodInvokeExpression( _
       New CodeTypeReferenceExpression("Telbebex.Resources.Dictionary"), _
       "ApplyResources", _
-       cse2 _
+       New CodeSnippetExpression("Me") _
       )
 
-      Dim cse As CodeExpressionStatement = New CodeExpressionStatement(CType(addForLanguageMethodInvoke, CodeExpression))
-      CType(parentSerializer, CodeStatementCollection).Add(CType(cse, CodeStatement))
+      CType(parentSerializer, CodeStatementCollection).Add(New CodeExpressionStatement(addForLanguageMethodInvoke))
     End If
 
     'Get the culture for saving the translation
     Dim lang2 As String = New CultureInfo(parent.SaveCulture).TwoLetterISOLanguageName
 
-    'Get the resource path which will save the localized texts
-    Dim res2 As String = parent.ResourcePath
-    Dim resPath2 As String = String.Empty
-
     'Get the resource file name
-    resPath2 = Path.Combine(res2, String.Format(resourcesFileName, lang2))
+    Dim resPath2 As String = Path.Combine(parent.ResourcePath, String.Format(resourcesFileName, lang2))
 
     'If there is a resource file name
     If Not resPath2 = String.Empty Then
@@ -444,8 +430,7 @@ Public Class ResourceSizeConverter
     End If
 
     If CStr(src).Contains(",") AndAlso IsNumeric(CStr(src).Split(","c)(0)) AndAlso IsNumeric(CStr(src).Split(","c)(1)) Then
-      Dim a As New Size(CInt(CDbl(CStr(src).Split(","c)(0))), CInt(CDbl(CStr(src).Split(","c)(1))))
-      Return a
+      Return New Size(CInt(CDbl(CStr(src).Split(","c)(0))), CInt(CDbl(CStr(src).Split(","c)(1))))
     End If
 
     Return Nothing
@@ -464,8 +449,7 @@ Public Class ResourceLocationConverter
     End If
 
     If CStr(src).Contains(",") AndAlso IsNumeric(CStr(src).Split(","c)(0)) AndAlso IsNumeric(CStr(src).Split(","c)(1)) Then
-      Dim a As New Point(CInt(CDbl(CStr(src).Split(","c)(0))), CInt(CDbl(CStr(src).Split(","c)(1))))
-      Return a
+      Return New Point(CInt(CDbl(CStr(src).Split(","c)(0))), CInt(CDbl(CStr(src).Split(","c)(1))))
     End If
 
     Return Nothing
