@@ -31,15 +31,15 @@ Friend Class MICodeDomSerializer
 
     ' The base deserializer runs first so that the form and its controls exist before their
     ' texts are replaced below.
-    Dim parentSerializer As Object = baseSerializer.Deserialize(manager, codeObject)
+    Dim deserialized As Object = baseSerializer.Deserialize(manager, codeObject)
 
     'Get the parent object
     Dim parent As MILocalizableForm = CType(CType(manager, DesignerSerializationManager).Container.Components(0), MILocalizableForm)
 
     ApplyResources(parent)
 
-    'return the serialized object
-    Return parentSerializer
+    'return the deserialized object
+    Return deserialized
   End Function
 
   ''' <summary>
@@ -65,19 +65,19 @@ Friend Class MICodeDomSerializer
       ' An empty file is created so that the reader always has something to open. With an empty
       ' table, the form and the other captioned controls show "NOT TRANSLATED".
       If Not File.Exists(resPath) Then
-        Dim rw1 As ResXResourceWriter = New ResXResourceWriter(resPath)
-        rw1.Generate()
-        rw1.Close()
+        Dim rw As ResXResourceWriter = New ResXResourceWriter(resPath)
+        rw.Generate()
+        rw.Close()
       End If
 
-      'open the file where are stored translat4ed texts
-      Dim rw As ResXResourceReader = New ResXResourceReader(resPath)
+      'open the file where are stored translated texts
+      Dim rr As ResXResourceReader = New ResXResourceReader(resPath)
 
       'initialize hashtable that will help to restore the translated names of the components
       resourcesTable = New Hashtable
 
       'Add all names from the resource file to the hashtable
-      For Each de As DictionaryEntry In rw
+      For Each de As DictionaryEntry In rr
         ' If a key appears twice, the last entry wins.
         If Me.resourcesTable.ContainsKey(de.Key) Then
           Me.resourcesTable(de.Key) = de.Value
@@ -87,7 +87,7 @@ Friend Class MICodeDomSerializer
       Next de
 
       'close the reader
-      rw.Close()
+      rr.Close()
 
       'retrieve the tooltip component which contains the suggestions
       Dim tt As ToolTip = GetToolTipComponent(parent)
@@ -104,7 +104,7 @@ Friend Class MICodeDomSerializer
 
     ' The base statements are built first so that the ApplyResources call can be appended after
     ' them and runs after every designed property assignment.
-    Dim parentSerializer As Object = baseSerializer.Serialize(manager, value)
+    Dim serialized As Object = baseSerializer.Serialize(manager, value)
 
     'Get the parent - i.e Form1
     Dim parent As MILocalizableForm = CType(value, MILocalizableForm)
@@ -131,44 +131,44 @@ Friend Class MICodeDomSerializer
           rw.Close()
         End If
       End If
-      Return parentSerializer
+      Return serialized
     End If
 
     ' The call is added only when the base result is a statement collection. The language file
     ' below is written either way.
-    If TypeOf parentSerializer Is System.CodeDom.CodeStatementCollection Then
+    If TypeOf serialized Is System.CodeDom.CodeStatementCollection Then
       'Add the call to load the localized resources in all cases
       ' The generated line names the type by its full namespace as a plain string, so renaming
       ' that type must be mirrored here.
-      Dim addForLanguageMethodInvoke As CodeMethodInvokeExpression = New CodeMethodInvokeExpression( _
+      Dim applyResourcesCall As CodeMethodInvokeExpression = New CodeMethodInvokeExpression( _
       New CodeTypeReferenceExpression("Telbebex.Resources.Dictionary"), _
       "ApplyResources", _
        New CodeSnippetExpression("Me") _
       )
 
-      CType(parentSerializer, CodeStatementCollection).Add(New CodeExpressionStatement(addForLanguageMethodInvoke))
+      CType(serialized, CodeStatementCollection).Add(New CodeExpressionStatement(applyResourcesCall))
     End If
 
     'Get the culture for saving the translation
-    Dim lang2 As String = New CultureInfo(parent.SaveCulture).TwoLetterISOLanguageName
+    Dim saveLang As String = New CultureInfo(parent.SaveCulture).TwoLetterISOLanguageName
 
     'Get the resource file name
-    Dim resPath2 As String = Path.Combine(parent.ResourcePath, String.Format(resourcesFileName, lang2))
+    Dim savePath As String = Path.Combine(parent.ResourcePath, String.Format(resourcesFileName, saveLang))
 
     'If there is a resource file name
-    If Not resPath2 = String.Empty Then
+    If Not savePath = String.Empty Then
 
       'Save the translated texts if they are not escaped (UNTRANSLATED)
-      Dim rw2 As New XMLStore(resPath2)
+      Dim rw As New XMLStore(savePath)
       ' XMLStore merges into the existing file. Keys not written in this save keep their stored
       ' values.
-      WriteLocalizedControlCollection(GetToolTipComponent(parent), parent, rw2)
-      rw2.Generate()
-      rw2.Close()
+      WriteLocalizedControlCollection(GetToolTipComponent(parent), parent, rw)
+      rw.Generate()
+      rw.Close()
     End If
 
-    'Return the fake serialized object
-    Return parentSerializer
+    'Return the serialized object
+    Return serialized
   End Function
 
   ''' <summary>
